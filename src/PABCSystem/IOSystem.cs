@@ -1,0 +1,33 @@
+using PABCSystem;
+
+namespace PABCSystem
+{
+	/// <summary>
+	/// The read overloads store the value through ref, so it lands in the caller's variable.
+	/// </summary>
+	public interface IOSystem
+	{
+		int peek();
+		char read_symbol();
+		void read(ref int x);
+		void read(ref double x);
+		void read(ref char x);
+		void read(ref string x);
+		void read(ref byte x);
+		void read(ref sbyte x);
+		void read(ref short x);
+		void read(ref ushort x);
+		void read(ref uint x);
+		void read(ref long x);
+		void read(ref ulong x);
+		void read(ref float x);
+		void read(ref bool x);
+		void readln();
+		void write(object obj);
+		/// <summary>
+		/// Implementers need an unsafe context to accept a raw pointer.
+		/// </summary>
+		unsafe void write(void* p);
+		void writeln();
+	}
+}
