@@ -10,8 +10,8 @@ namespace zmeyka
 	{
 		public static ScreenBuffer md;
 		public static FieldMatrix m;
-		public static CoordArray zmeyax;
-		public static CoordArray zmeyay;
+		public static IntBuffer zmeyax;
+		public static IntBuffer zmeyay;
 		public static int shir;
 		public static int score;
 		public static int i;
@@ -579,7 +579,7 @@ namespace zmeyka
 				PABCSystem_implementation______.PABCSystem_implementation______.__InitModule__();
 				PABCExtensions_implementation______.PABCExtensions_implementation______.__InitModule__();
 				__RunMode_implementation______.__RunMode_implementation______.__InitModule__();
-				CRT_implementation______.CRT_implementation______.__InitModule__();
+				CRT_implementation______.CRT_implementation______.__InitModule();
 			}
 		}
 
@@ -591,8 +591,8 @@ namespace zmeyka
 		{
 			if (md == null) md = new ScreenBuffer();
 			if (m == null) m = new FieldMatrix();
-			if (zmeyax == null) zmeyax = new CoordArray();
-			if (zmeyay == null) zmeyay = new CoordArray();
+			if (zmeyax == null) zmeyax = new IntBuffer();
+			if (zmeyay == null) zmeyay = new IntBuffer();
 		}
 	}
 }

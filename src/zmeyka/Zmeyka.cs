@@ -7,6 +7,8 @@ namespace zmeyka
 {
 public sealed partial class CharTable : IEnumerable, IEnumerable<char>
 {
+  public char[] NullBasedArray;
+  
   public CharTable Clone()
   {
     CharTable __result__ = new CharTable();
@@ -70,6 +72,8 @@ public sealed partial class CharTable : IEnumerable, IEnumerable<char>
 
 public sealed partial class IntTable : IEnumerable, IEnumerable<int>
 {
+  public int[] NullBasedArray;
+  
   public IntTable Clone()
   {
     IntTable __result__ = new IntTable();
@@ -120,6 +124,8 @@ public sealed partial class IntTable : IEnumerable, IEnumerable<int>
 
 public sealed partial class IntBuffer : IEnumerable, IEnumerable<int>
 {
+  public int[] NullBasedArray;
+  
   public IntBuffer Clone()
   {
     IntBuffer __result__ = new IntBuffer();
@@ -167,6 +173,50 @@ public sealed partial class IntBuffer : IEnumerable, IEnumerable<int>
       	return true;
     }
     return false;
+  }
+}
+
+public sealed partial class ScreenBuffer
+{
+  public CharTable[] NullBasedArray;
+  
+  
+  /// <summary>
+  /// Row 1 is the top console row of the field; the valid range is 1 to 64.
+  /// </summary>
+  [IndexerName("index")]
+  internal CharTable this[int position]
+  {
+    get => NullBasedArray[position - 1];
+  }
+  
+  
+  public  ScreenBuffer()
+  {
+    this.NullBasedArray = new CharTable[64];
+    for (int index = 0; index < 64; ++index) this.NullBasedArray[index] = new CharTable();
+  }
+}
+
+public sealed partial class FieldMatrix
+{
+  public IntTable[] NullBasedArray;
+  
+  
+  /// <summary>
+  /// Row 1 is the top field row; the valid range is 1 to 128.
+  /// </summary>
+  [IndexerName("index")]
+  internal IntTable this[int position]
+  {
+    get => NullBasedArray[position - 1];
+  }
+  
+  
+  public  FieldMatrix()
+  {
+    this.NullBasedArray = new IntTable[128];
+    for (int index = 0; index < 128; ++index) this.NullBasedArray[index] = new IntTable();
   }
 }
 
