@@ -1,6 +1,7 @@
 Namespace Zmeyka
 Public Class Form1
     Dim score As Integer = 0
+    Dim generator As New Random()
 
     Private Sub Form1_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown 'моментальное перемещение квадрада
         ' Point is a structure, so this is a copy; the move takes effect only when it is assigned
@@ -22,7 +23,7 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        apple.Location = New Point(New Random().Next(0, 490), New Random().Next(0, 490))
+        apple.Location = New Point(generator.Next(0, 490), generator.Next(0, 490))
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick 'следит за местоположением яблока и добавляет очки
@@ -33,7 +34,7 @@ Public Class Form1
             snake.Width += 10
             score += 1
             ' Next excludes 490, so each coordinate falls in 0 to 489.
-            apple.Location = New Point(New Random().Next(0, 490), New Random().Next(0, 490))
+            apple.Location = New Point(generator.Next(0, 490), generator.Next(0, 490))
         End If
 
     End Sub

@@ -173,6 +173,7 @@ namespace zmeyka
 			if (x == ex && y == ey)
 			{
 				shir = shir + 4;
+				score = score + 1;
 				zmeyax.NullBasedArray[shir - 3 - 1] = x;
 				zmeyay.NullBasedArray[shir - 3 - 1] = y;
 				zmeyax.NullBasedArray[shir - 2 - 1] = x;

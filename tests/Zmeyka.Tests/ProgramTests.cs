@@ -18,6 +18,7 @@ namespace Zmeyka.Tests
 			Program.zmeyay = null;
 			Program.InitArrays();
 			Program.shir = 8;
+			Program.score = 0;
 			Program.t = 0;
 			for (int k = 0; k < 8; k++)
 			{
