@@ -11,11 +11,11 @@ public sealed partial class CharTable : IEnumerable, IEnumerable<char>
   
   public CharTable Clone()
   {
-    CharTable __result__ = new CharTable();
+    CharTable clone = new CharTable();
     // Copies all 128 elements into the new table's own array, so later writes to either table do
     // not affect the other.
-    Array.Copy((Array) NullBasedArray, (Array) __result__.NullBasedArray, 128);
-    return __result__;
+    Array.Copy(NullBasedArray, clone.NullBasedArray, 128);
+    return clone;
   }
   
   
@@ -30,7 +30,7 @@ public sealed partial class CharTable : IEnumerable, IEnumerable<char>
   
   public System.Collections.IEnumerator GetEnumerator()
   {
-    return ((IEnumerable) this.NullBasedArray).GetEnumerator();
+    return this.NullBasedArray.GetEnumerator();
   }
   
   /// <summary>
@@ -76,9 +76,9 @@ public sealed partial class IntTable : IEnumerable, IEnumerable<int>
   
   public IntTable Clone()
   {
-    IntTable __result__ = new IntTable();
-    Array.Copy((Array) NullBasedArray, (Array) __result__.NullBasedArray, 128);
-    return __result__;
+    IntTable clone = new IntTable();
+    Array.Copy(NullBasedArray, clone.NullBasedArray, 128);
+    return clone;
   }
   
   
@@ -91,7 +91,7 @@ public sealed partial class IntTable : IEnumerable, IEnumerable<int>
   
   public System.Collections.IEnumerator GetEnumerator()
   {
-    return ((IEnumerable) this.NullBasedArray).GetEnumerator();
+    return this.NullBasedArray.GetEnumerator();
   }
   
   IEnumerator<int> IEnumerable<int>.GetEnumerator() => ((IEnumerable<int>) this.NullBasedArray).GetEnumerator();
@@ -128,10 +128,10 @@ public sealed partial class IntBuffer : IEnumerable, IEnumerable<int>
   
   public IntBuffer Clone()
   {
-    IntBuffer __result__ = new IntBuffer();
+    IntBuffer clone = new IntBuffer();
     // Only 64 elements are copied, which matches this buffer's array size.
-    Array.Copy((Array) NullBasedArray, (Array) __result__.NullBasedArray, 64);
-    return __result__;
+    Array.Copy(NullBasedArray, clone.NullBasedArray, 64);
+    return clone;
   }
   
   
@@ -145,7 +145,7 @@ public sealed partial class IntBuffer : IEnumerable, IEnumerable<int>
   
   public System.Collections.IEnumerator GetEnumerator()
   {
-    return ((IEnumerable) this.NullBasedArray).GetEnumerator();
+    return this.NullBasedArray.GetEnumerator();
   }
   
   IEnumerator<int> IEnumerable<int>.GetEnumerator() => ((IEnumerable<int>) this.NullBasedArray).GetEnumerator();
