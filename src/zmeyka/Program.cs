@@ -27,8 +27,6 @@ namespace zmeyka
 		public static byte t;
 		public static bool death;
 		public static char key;
-		public static object[] lostMessage = null;
-		public static object[] wonMessage = null;
 		public static bool initialized = false;
 
 		public static void Main()
@@ -62,19 +60,8 @@ namespace zmeyka
 				CRT.CRT.TextColor(1 + PABCSystem.PABCSystem.Random(15));
 			}
 			CRT.CRT.GotoXY(2, 2);
-			object[] header = new object[11];
-			header[0] = score;
-			header[1] = "   ";
-			header[2] = shir;
-			header[3] = "   ";
-			header[4] = zmeyax.NullBasedArray[0];
-			header[5] = '/';
-			header[6] = zmeyay.NullBasedArray[0];
-			header[7] = "     ";
-			header[8] = zmeyax.NullBasedArray[shir - 1];
-			header[9] = '/';
-			header[10] = zmeyay.NullBasedArray[shir - 1];
-			PABCSystem.PABCSystem.Write(header);
+			PABCSystem.PABCSystem.Write(score, "   ", shir, "   ", zmeyax.NullBasedArray[0], '/', zmeyay.NullBasedArray[0],
+				"     ", zmeyax.NullBasedArray[shir - 1], '/', zmeyay.NullBasedArray[shir - 1]);
 			for (byte row = 1; row <= 64; row++)
 			{
 				for (byte col = 1; col <= 128; col++)
@@ -438,8 +425,8 @@ namespace zmeyka
 					if (t == 4)
 					{
 						key = CRT.CRT.ReadKey();
-						int br = key;
-						switch (br)
+						int code = key;
+						switch (code)
 						{
 							case 27:
 								do
@@ -551,21 +538,11 @@ namespace zmeyka
 			CRT.CRT.GotoXY(2, 2);
 			if (death)
 			{
-				System.Array.Resize(ref lostMessage, 4);
-				lostMessage[0] = "Ns ghjbuhfk ";
-				lostMessage[1] = score;
-				lostMessage[2] = "  ";
-				lostMessage[3] = shir;
-				PABCSystem.PABCSystem.Write(lostMessage);
+				PABCSystem.PABCSystem.Write("Ns ghjbuhfk ", score, "  ", shir);
 			}
 			else
 			{
-				System.Array.Resize(ref wonMessage, 4);
-				wonMessage[0] = "Ns dsbuhfk ";
-				wonMessage[1] = score;
-				wonMessage[2] = "  ";
-				wonMessage[3] = shir;
-				PABCSystem.PABCSystem.Write(wonMessage);
+				PABCSystem.PABCSystem.Write("Ns dsbuhfk ", score, "  ", shir);
 			}
 		}
 
