@@ -6,20 +6,20 @@ Public Class Form1
     Private Sub Form1_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown 'моментальное перемещение квадрада
         ' Point is a structure, so this is a copy; the move takes effect only when it is assigned
         ' back below.
-        Dim speed As Point = snake.Location
+        Dim position As Point = snake.Location
         Dim moveSpeed As Integer = 10
         Select Case e.KeyCode
             Case Keys.W
-                speed.Y -= moveSpeed
+                position.Y -= moveSpeed
             Case Keys.A
-                speed.X -= moveSpeed
+                position.X -= moveSpeed
             Case Keys.S
-                speed.Y += moveSpeed
+                position.Y += moveSpeed
             Case Keys.D
-                speed.X += moveSpeed
+                position.X += moveSpeed
 
         End Select
-        snake.Location = speed
+        snake.Location = position
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
